@@ -35,3 +35,39 @@ Public Class StartPageTests
         Assert.Equal("12", New _Default().digit2(12))
     End Sub
 End Class
+
+Public Class Students
+    Inherits Site
+
+    Public Sub New()
+        MyBase.New("INSERT INTO student VALUES ('4321', 'Somchai', '4', '2', '7', '01/02/2552'), ('12&34', 'Mana', '4', '2', '8', '01/02/2552'), ('5678', 'Suda', '5', '1', '3', '15/11/2551'), ('9', 'A', '1', '1', '1', '1/1/2555'), ('9', 'B', '1', '1', '2', '1/1/2555');")
+    End Sub
+End Class
+
+Public Class LoginTests
+    Implements IClassFixture(Of Students)
+
+    Private ReadOnly site As Students
+
+    Public Sub New(ByVal site As Students)
+        Me.site = site
+    End Sub
+
+    <Theory>
+    <InlineData("Button1")>
+    <InlineData("Button2")>
+    Public Sub EachStudentLandsOnDefault2(ByVal button As String)
+        Assert.Contains("<span id=""Label1"">4321</span>", site.LogIn(button, "4321", "01/02/2552"))
+        Assert.Contains("<span id=""Label1"">5678</span>", site.LogIn(button, "5678", "15/11/2551"))
+    End Sub
+
+    <Theory>
+    <InlineData("Button1")>
+    <InlineData("Button2")>
+    Public Sub AnythingButOneMatchShowsNotFound(ByVal button As String)
+        Assert.Contains(">* ไม่พบข้อมูลนักเรียนหมายเลขประจำตัว [12&amp;34] *<", site.LogIn(button, "12&34", "02/01/2552"))
+        Assert.Contains(">* ไม่พบข้อมูลนักเรียนหมายเลขประจำตัว [] *<", site.LogIn(button, "", "01/02/2552"))
+        ' Two rows with the same ID and birthday are not one student.
+        Assert.Contains(">* ไม่พบข้อมูลนักเรียนหมายเลขประจำตัว [9] *<", site.LogIn(button, "9", "1/1/2555"))
+    End Sub
+End Class
