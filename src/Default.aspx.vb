@@ -11,6 +11,7 @@ Imports System.Web.UI.WebControls
 Partial Class _Default
     Inherits System.Web.UI.Page
     Implements System.Web.SessionState.IRequiresSessionState
+    Private Shared ReadOnly CounterLock As New Object
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Session.Timeout = 10
@@ -18,28 +19,31 @@ Partial Class _Default
         c_str = "YOUR_DB_PASSWORD"
         Dim myAccess As String = Server.MapPath("~/semesterweb.accdb")
         Dim NumberFile As String = Server.MapPath("~/nCounter.txt")
-        Dim fs As FileStream = New FileStream(NumberFile, FileMode.Open)
-        Dim sr As StreamReader = New StreamReader(fs)
         Dim n As Long = 0
-        Dim mytext As String
-        mytext = sr.ReadLine
-        ' Val reads only leading digits, so text that is not a number counts as 0 and the count
-        ' restarts at 1; for example "41" becomes 42.
-        If mytext = vbNullString Then
-            n = 1
-        Else
-            n = Val(mytext) + 1
-        End If
-        sr.Close()
-        fs.Close()
+        ' Loads that come at once take turns, so none reads the count while another writes it.
+        SyncLock CounterLock
+            Dim fs As FileStream = New FileStream(NumberFile, FileMode.Open)
+            Dim sr As StreamReader = New StreamReader(fs)
+            Dim mytext As String
+            mytext = sr.ReadLine
+            ' Val reads only leading digits, so text that is not a number counts as 0 and the count
+            ' restarts at 1; for example "41" becomes 42.
+            If mytext = vbNullString Then
+                n = 1
+            Else
+                n = Val(mytext) + 1
+            End If
+            sr.Close()
+            fs.Close()
 
-        ' FileMode.Create truncates the file, so the new count replaces the old text instead of
-        ' being appended to it.
-        fs = New FileStream(NumberFile, FileMode.Create)
-        Dim sw As StreamWriter = New StreamWriter(fs)
-        sw.Write(n.ToString())
-        sw.Close()
-        fs.Close()
+            ' FileMode.Create truncates the file, so the new count replaces the old text instead of
+            ' being appended to it.
+            fs = New FileStream(NumberFile, FileMode.Create)
+            Dim sw As StreamWriter = New StreamWriter(fs)
+            sw.Write(n.ToString())
+            sw.Close()
+            fs.Close()
+        End SyncLock
 
         Dim mys As String = Server.MapPath("~/language.txt")
         Dim fss As FileStream = New FileStream(mys, FileMode.Open)

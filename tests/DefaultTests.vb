@@ -19,6 +19,9 @@ Public Class StartPageTests
             Assert.Contains("name=""Button1""", page)
             Assert.DoesNotContain("name=""Button2""", page)
             Assert.Equal("3", File.ReadAllText(Path.Combine(site.Folder, "nCounter.txt")))
+            ' Loads that come at once each count once.
+            Threading.Tasks.Parallel.For(0, 20, Sub(i) site.GetPage("Default.aspx"))
+            Assert.Equal("23", File.ReadAllText(Path.Combine(site.Folder, "nCounter.txt")))
         End Using
     End Sub
 
