@@ -137,42 +137,45 @@ Partial Class _Default
             myConn = Nothing
 
 
-            Dim myConn_term As New OleDbConnection(myConnStr)
+            ' First loads that come at once take turns, so none reads RecStatus9 while another updates it.
+            SyncLock CounterLock
+                Dim myConn_term As New OleDbConnection(myConnStr)
 
-            Dim myQuery2 As String = _
-            "SELECT top 1 [Created], [xEDBE] , [xTerm], [RecStatus9] FROM [SemesterSetting]"
-            Dim myAdapter2 As New OleDbDataAdapter(myQuery2, myConn_term)
-            Dim myds2 As New DataSet()
-            myAdapter2.Fill(myds2, "setting")
-            Label2.Text = "ภาคเรียนที่/Semester " & myds2.Tables("setting").Rows(0)("xTerm").ToString & "     ปีการศึกษา/Year " & myds2.Tables("setting").Rows(0)("xEDBE").ToString
-            Label3.Text = "ปรับปรุง/Update    " & myds2.Tables("setting").Rows(0)("Created").ToString
-            ' This shows the database count plus one over the file count; for example RecStatus9 =
-            ' 99 and n = 42 gives "[100/42]".
-            Label4.Text = "[" & (myds2.Tables("setting").Rows(0)("RecStatus9") + 1).ToString & "/" & n.ToString & "]"
-            Dim sloop As String = "update [SemesterSetting] set [RecStatus9] = " & (myds2.Tables("setting").Rows(0)("RecStatus9") + 1).ToString
+                Dim myQuery2 As String = _
+                "SELECT top 1 [Created], [xEDBE] , [xTerm], [RecStatus9] FROM [SemesterSetting]"
+                Dim myAdapter2 As New OleDbDataAdapter(myQuery2, myConn_term)
+                Dim myds2 As New DataSet()
+                myAdapter2.Fill(myds2, "setting")
+                Label2.Text = "ภาคเรียนที่/Semester " & myds2.Tables("setting").Rows(0)("xTerm").ToString & "     ปีการศึกษา/Year " & myds2.Tables("setting").Rows(0)("xEDBE").ToString
+                Label3.Text = "ปรับปรุง/Update    " & myds2.Tables("setting").Rows(0)("Created").ToString
+                ' This shows the database count plus one over the file count; for example RecStatus9 =
+                ' 99 and n = 42 gives "[100/42]".
+                Label4.Text = "[" & (myds2.Tables("setting").Rows(0)("RecStatus9") + 1).ToString & "/" & n.ToString & "]"
+                Dim sloop As String = "update [SemesterSetting] set [RecStatus9] = " & (myds2.Tables("setting").Rows(0)("RecStatus9") + 1).ToString
 
-            If statusLicense Then
-                Button1.Enabled = True
-                Button2.Enabled = True
-            Else
-                Button1.Enabled = False
-                Button2.Enabled = False
-            End If
-            myds2 = Nothing
-            myConn_term.Close()
-            myConn_term = Nothing
-            Dim myConnLoop As New OleDbConnection(myConnStr)
-            ' ExecuteNonQuery needs an open connection, unlike Fill.
-            myConnLoop.Open()
-            Dim myCommandLoop As OleDbCommand = New OleDbCommand(sloop, myConnLoop)
-            Try
-                myCommandLoop.ExecuteNonQuery()
-            Catch ex As Exception
-                ' A failed counter update shows its error text in Label4 instead of failing the
-                ' page.
-                Label4.Text = ex.Message.ToString
-            End Try
-            myConnLoop.Close()
+                If statusLicense Then
+                    Button1.Enabled = True
+                    Button2.Enabled = True
+                Else
+                    Button1.Enabled = False
+                    Button2.Enabled = False
+                End If
+                myds2 = Nothing
+                myConn_term.Close()
+                myConn_term = Nothing
+                Dim myConnLoop As New OleDbConnection(myConnStr)
+                ' ExecuteNonQuery needs an open connection, unlike Fill.
+                myConnLoop.Open()
+                Dim myCommandLoop As OleDbCommand = New OleDbCommand(sloop, myConnLoop)
+                Try
+                    myCommandLoop.ExecuteNonQuery()
+                Catch ex As Exception
+                    ' A failed counter update shows its error text in Label4 instead of failing the
+                    ' page.
+                    Label4.Text = ex.Message.ToString
+                End Try
+                myConnLoop.Close()
+            End SyncLock
         End If
         Me.TextBox1.Focus()
 
