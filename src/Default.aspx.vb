@@ -57,14 +57,13 @@ Partial Class _Default
             Button2.Visible = False
         Else
             ' The first character controls Button1 and the second controls Button2, where "1"
-            ' shows the button; for example "10" shows only Button1. A non-empty line shorter than
-            ' two characters makes Substring throw.
+            ' shows the button; for example "10" or "1" shows only Button1.
             If ts.Substring(0, 1) = "1" Then
                 Button1.Visible = True
             Else
                 Button1.Visible = False
             End If
-            If ts.Substring(1, 1) = "1" Then
+            If Mid(ts, 2, 1) = "1" Then
                 Button2.Visible = True
             Else
                 Button2.Visible = False
