@@ -171,7 +171,7 @@ Partial Class _Default
                 Catch ex As Exception
                     ' A failed counter update shows its error text in Label4 instead of failing the
                     ' page.
-                    Label4.Text = ex.Message.ToString
+                    Label4.Text = ex.Message
                 End Try
                 myConnLoop.Close()
             End SyncLock
@@ -197,8 +197,8 @@ Partial Class _Default
     ''' same order as the two ? marks in the query.
     ''' </summary>
     Protected Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
-        Dim TextBox1_txt As String = TextBox1.Text.ToString()
-        Dim TextBox2_txt As String = TextBox2.Text.ToString()
+        Dim TextBox1_txt As String = TextBox1.Text
+        Dim TextBox2_txt As String = TextBox2.Text
         Dim c_str As String
         c_str = "YOUR_DB_PASSWORD"
         Dim myAccess As String = Server.MapPath("~/semesterweb.accdb")
@@ -242,8 +242,8 @@ Partial Class _Default
     ''' button raised the event.
     ''' </summary>
     Protected Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.Click
-        Dim TextBox1_txt As String = TextBox1.Text.ToString()
-        Dim TextBox2_txt As String = TextBox2.Text.ToString()
+        Dim TextBox1_txt As String = TextBox1.Text
+        Dim TextBox2_txt As String = TextBox2.Text
         Dim c_str As String
         c_str = "YOUR_DB_PASSWORD"
         Dim myAccess As String = Server.MapPath("~/semesterweb.accdb")
