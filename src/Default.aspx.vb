@@ -75,7 +75,6 @@ Partial Class _Default
 
         Dim sch_id As String = "None"
         Dim sch_name As String = "None"
-        Dim statusCounter As Long = 0
         Dim statusLicense As Boolean = True
 
         Dim ff As String = Server.MapPath("~/SchoolLicense.txt")
