@@ -15,8 +15,8 @@ Partial Class _Default
 
     Protected Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Session.Timeout = 10
-        Dim c_str As String
-        c_str = "YOUR_DB_PASSWORD"
+        Dim dbPassword As String
+        dbPassword = "YOUR_DB_PASSWORD"
         Dim myAccess As String = Server.MapPath("~/semesterweb.accdb")
         Dim NumberFile As String = Server.MapPath("~/nCounter.txt")
         Dim n As Long = 0
@@ -109,7 +109,7 @@ Partial Class _Default
         If Not Page.IsPostBack Then
             Dim myConnStr As String
             myConnStr = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" _
-            & myAccess & ";Jet OLEDB:Database Password=" & c_str & ";Persist Security Info=False"
+            & myAccess & ";Jet OLEDB:Database Password=" & dbPassword & ";Persist Security Info=False"
             Dim myConn As New OleDbConnection(myConnStr)
 
             Dim myQuery1 As String = _
@@ -198,13 +198,13 @@ Partial Class _Default
     Protected Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
         Dim TextBox1_txt As String = TextBox1.Text
         Dim TextBox2_txt As String = TextBox2.Text
-        Dim c_str As String
-        c_str = "YOUR_DB_PASSWORD"
+        Dim dbPassword As String
+        dbPassword = "YOUR_DB_PASSWORD"
         Dim myAccess As String = Server.MapPath("~/semesterweb.accdb")
 
         Dim myConnStr As String
         myConnStr = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" _
-        & myAccess & ";Jet OLEDB:Database Password=" & c_str & ";Persist Security Info=False"
+        & myAccess & ";Jet OLEDB:Database Password=" & dbPassword & ";Persist Security Info=False"
         Dim myConn As New OleDbConnection(myConnStr)
         Dim myQuery As String = "SELECT [ID], [NAMEX] , [xYearth], [xROOM],[xORDINAL],[BIRTHDAY] FROM [student] where [id] = ? and BIRTHDAY = ?"
         Dim myAdapter As New OleDbDataAdapter(myQuery, myConn)
@@ -243,13 +243,13 @@ Partial Class _Default
     Protected Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.Click
         Dim TextBox1_txt As String = TextBox1.Text
         Dim TextBox2_txt As String = TextBox2.Text
-        Dim c_str As String
-        c_str = "YOUR_DB_PASSWORD"
+        Dim dbPassword As String
+        dbPassword = "YOUR_DB_PASSWORD"
         Dim myAccess As String = Server.MapPath("~/semesterweb.accdb")
 
         Dim myConnStr As String
         myConnStr = "Provider=Microsoft.ACE.OLEDB.12.0;Data Source=" _
-        & myAccess & ";Jet OLEDB:Database Password=" & c_str & ";Persist Security Info=False"
+        & myAccess & ";Jet OLEDB:Database Password=" & dbPassword & ";Persist Security Info=False"
         Dim myConn As New OleDbConnection(myConnStr)
         Dim myQuery As String = "SELECT [ID], [NAMEX] , [xYearth], [xROOM],[xORDINAL],[BIRTHDAY] FROM [student] where [id] = ? and BIRTHDAY = ?"
         Dim myAdapter As New OleDbDataAdapter(myQuery, myConn)
