@@ -45,25 +45,25 @@ Partial Class _Default
             fs.Close()
         End SyncLock
 
-        Dim mys As String = Server.MapPath("~/language.txt")
-        Dim fss As FileStream = New FileStream(mys, FileMode.Open)
+        Dim LanguageFile As String = Server.MapPath("~/language.txt")
+        Dim fss As FileStream = New FileStream(LanguageFile, FileMode.Open)
         Dim ss As StreamReader = New StreamReader(fss)
 
-        Dim ts As String
-        ts = ss.ReadLine
+        Dim languageLine As String
+        languageLine = ss.ReadLine
         ' An empty or missing first line shows only Button1.
-        If ts = vbNullString Then
+        If languageLine = vbNullString Then
             Button1.Visible = True
             Button2.Visible = False
         Else
             ' The first character controls Button1 and the second controls Button2, where "1"
             ' shows the button; for example "10" or "1" shows only Button1.
-            If ts.Substring(0, 1) = "1" Then
+            If languageLine.Substring(0, 1) = "1" Then
                 Button1.Visible = True
             Else
                 Button1.Visible = False
             End If
-            If Mid(ts, 2, 1) = "1" Then
+            If Mid(languageLine, 2, 1) = "1" Then
                 Button2.Visible = True
             Else
                 Button2.Visible = False
